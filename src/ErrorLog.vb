@@ -31,6 +31,7 @@ Public Class ErrorLog
         ' Add accepts only LogException, so every entry casts.
         For counter As Int64 = 0 To LogException.Count - 1
             logExcp = CType(LogException(counter), LogException)
+            dt_Exception.Rows.Add(logExcp.Source, logExcp.Message)
         Next
 
         Return dt_Exception

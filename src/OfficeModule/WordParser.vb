@@ -110,8 +110,8 @@ Partial Public Class WordParser
                     ParagraphText = ParagraphText.Trim(vbNullChar)
                     ParagraphText = ParagraphText.Trim()
 
-                    ' Words counts the paragraph mark, so a bare mark gives 1. Any single-word
-                    ' paragraph also takes this branch and is deleted.
+                    ' Words counts the paragraph mark as one more word, so a bare mark gives 1 and a
+                    ' single-word paragraph 2.
                     If doc.Paragraphs(iCount).Range.Words.Count = 1 Or ParagraphText = "" Or ParagraphText = String.Empty Then
                         ParagraphDefination = ParagraphSetting.EmptyParagraph
                     Else
