@@ -67,7 +67,7 @@ Namespace Microsoft.Office.Interop.Excel
         Public ReadOnly Property UsedRange() As Range
             Get
                 Dim used As List(Of Object()) = _rows.SkipWhile(AddressOf IsEmptyRow).Reverse().SkipWhile(AddressOf IsEmptyRow).Reverse().ToList()
-                Dim firstColumn As Integer = used.Select(Function(r) Array.FindIndex(r, Function(v) v IsNot Nothing)).DefaultIfEmpty(0).Min()
+                Dim firstColumn As Integer = used.Where(Function(r) Not IsEmptyRow(r)).Select(Function(r) Array.FindIndex(r, Function(v) v IsNot Nothing)).DefaultIfEmpty(0).Min()
                 Return New Range(used.Select(Function(r) r.Skip(firstColumn).ToArray()).ToList())
             End Get
         End Property
