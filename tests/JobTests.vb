@@ -33,8 +33,9 @@ Public Class JobTests
     <Fact>
     Public Sub Restyle_StarMatchesEveryParagraphOutsideTables()
         files.Process("All").Dispose()
-        Assert.Equal(9, files.Paragraphs().Where(Function(p) p.EndsWith("|BODY TEXT")).Count())
-        Assert.Contains("Intro in a table|NORMAL", files.Paragraphs())
+        Dim paragraphs As List(Of String) = files.Paragraphs()
+        Assert.Equal(9, paragraphs.Where(Function(p) p.EndsWith("|BODY TEXT")).Count())
+        Assert.Contains("Intro in a table|NORMAL", paragraphs)
     End Sub
 
     <Fact>
