@@ -7,6 +7,7 @@ Namespace Microsoft.Office.Interop.Word
         wdListNoNumbering = 0
         wdListBullet = 2
         wdListSimpleNumbering = 3
+        wdListPictureBullet = 6
     End Enum
 
     Public Class ApplicationClass
@@ -240,8 +241,8 @@ Namespace Microsoft.Office.Interop.Word
         End Sub
 
         ''' <summary>
-        ''' From the paragraph's numbering: a bullet format gives wdListBullet, another format
-        ''' wdListSimpleNumbering, none wdListNoNumbering.
+        ''' From the paragraph's numbering: a picture bullet gives wdListPictureBullet, a bullet
+        ''' format wdListBullet, another format wdListSimpleNumbering, none wdListNoNumbering.
         ''' </summary>
         Public ReadOnly Property ListType() As WdListType
             Get
@@ -253,9 +254,12 @@ Namespace Microsoft.Office.Interop.Word
                 Dim level As Integer = If(numbering.NumberingLevelReference?.Val?.Value, 0)
                 Dim instance As W.NumberingInstance = _document.Numbering.Elements(Of W.NumberingInstance)().First(Function(n) n.NumberID.Value = numId)
                 Dim abstract As W.AbstractNum = _document.Numbering.Elements(Of W.AbstractNum)().First(Function(a) a.AbstractNumberId.Value = instance.AbstractNumId.Val.Value)
-                Dim format As W.NumberingFormat = abstract.Elements(Of W.Level)().FirstOrDefault(Function(l) l.LevelIndex.Value = level)?.NumberingFormat
+                Dim listLevel As W.Level = abstract.Elements(Of W.Level)().FirstOrDefault(Function(l) l.LevelIndex.Value = level)
+                Dim format As W.NumberingFormat = listLevel?.NumberingFormat
                 If format Is Nothing Then
                     Return WdListType.wdListNoNumbering
+                ElseIf listLevel.LevelPictureBulletId IsNot Nothing Then
+                    Return WdListType.wdListPictureBullet
                 ElseIf format.Val.Value = W.NumberFormatValues.Bullet Then
                     Return WdListType.wdListBullet
                 End If

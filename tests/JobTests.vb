@@ -24,6 +24,7 @@ Public Class JobTests
             "- item|LIST BULLET",
             "12. Scope|LIST NUMBER",
             "Apples|LIST BULLET",       ' a Word bullet
+            "Pears|NORMAL",             ' a picture bullet after an empty paragraph
             "Missing one|NORMAL",       ' its style is not in the template
             "Missing two|NORMAL",
             "Intro in a table|NORMAL",
@@ -34,7 +35,7 @@ Public Class JobTests
     Public Sub Restyle_StarMatchesEveryParagraphOutsideTables()
         files.Process("All").Dispose()
         Dim paragraphs As List(Of String) = files.Paragraphs()
-        Assert.Equal(9, paragraphs.Where(Function(p) p.EndsWith("|BODY TEXT")).Count())
+        Assert.Equal(10, paragraphs.Where(Function(p) p.EndsWith("|BODY TEXT")).Count())
         Assert.Contains("Intro in a table|NORMAL", paragraphs)
     End Sub
 

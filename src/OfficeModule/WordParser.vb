@@ -115,6 +115,8 @@ Partial Public Class WordParser
                     If doc.Paragraphs(iCount).Range.Words.Count = 1 Or ParagraphText = "" Or ParagraphText = String.Empty Then
                         ParagraphDefination = ParagraphSetting.EmptyParagraph
                     Else
+                        ' Other list types, such as picture bullets, are styled as plain paragraphs.
+                        ParagraphDefination = ParagraphSetting.ParagaraphStyle
                         If doc.Paragraphs(iCount).Range.ListFormat.ListType = WdListType.wdListNoNumbering Then
                             ParagraphDefination = ParagraphSetting.ParagaraphStyle
                         End If
