@@ -82,12 +82,6 @@ Public Class ExcelParser
 
                 End If
 
-                oExcel.Quit()
-
-                releaseObject(oExcel)
-                releaseObject(oBooks)
-                releaseObject(oSheets)
-
 
                 Return ExcelStylesList
 
@@ -96,6 +90,15 @@ Public Class ExcelParser
                 ErrorLog.Add(LogExcp)
                 Return Nothing
 
+            Finally
+                ' Excel is quit and released whether or not the sheet was read.
+                If oExcel Is Nothing = False Then
+                    oExcel.Quit()
+                End If
+
+                releaseObject(oExcel)
+                releaseObject(oBooks)
+                releaseObject(oSheets)
             End Try
         Else
 
