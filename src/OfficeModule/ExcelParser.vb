@@ -5,13 +5,13 @@ Public Class ExcelParser
     Private _excelSheet As String
     Public Shared Function IsExcelFile(ByVal ExcelFilePath As String) As Boolean
 
-        Dim tmp As String
+        Dim extension As String
 
         ' The extension is the text after the last dot, and the match is case-sensitive. For
         ' example, "C:\rules.xlsx" gives "xlsx", but "Rules.XLSX" is rejected.
-        tmp = ExcelFilePath.Substring(ExcelFilePath.LastIndexOf(".") + 1)
+        extension = ExcelFilePath.Substring(ExcelFilePath.LastIndexOf(".") + 1)
 
-        If tmp = "xlsx" Or tmp = "xls" Then
+        If extension = "xlsx" Or extension = "xls" Then
             Return True
         Else
             Return False
@@ -25,41 +25,41 @@ Public Class ExcelParser
     ''' </summary>
     Public Function PasreExcelStyle() As ArrayList
         Dim oExcel As Object
-        Dim oBooks As Object
-        Dim oSheets As Object
+        Dim oBook As Object
         Dim oSheet As Object
+        Dim oRange As Object
         Dim oCell As Object
         Dim style As ExcelStyle
 
         If IsExcelFile(FilePath) Then
             Try
                 oExcel = CreateObject("Excel.Application")
-                oBooks = oExcel.Workbooks.Open(FilePath)
-                oSheets = oBooks.Worksheets(ExcelSheet)
-                oSheet = oSheets.UsedRange
+                oBook = oExcel.Workbooks.Open(FilePath)
+                oSheet = oBook.Worksheets(ExcelSheet)
+                oRange = oSheet.UsedRange
 
-                If oSheet Is Nothing = False Then
+                If oRange Is Nothing = False Then
 
                     ' Rows run from the bottom up to 2, so row 1 is skipped as a header and rules
                     ' come out in reverse sheet order. Cell indices are relative to UsedRange.
-                    For counter As Int64 = CLng(oSheet.Rows.Count) To 2 Step -1
+                    For counter As Int64 = CLng(oRange.Rows.Count) To 2 Step -1
                         style = New ExcelStyle()
 
-                        oCell = oSheet.Cells(counter, 1)
+                        oCell = oRange.Cells(counter, 1)
                         If oCell.value Is Nothing Then
                             style.SearchString = String.Empty
                         Else
                             style.SearchString = oCell.value
                         End If
 
-                        oCell = oSheet.Cells(counter, 2)
+                        oCell = oRange.Cells(counter, 2)
                         If oCell.value Is Nothing Then
                             style.Style = String.Empty
                         Else
                             style.Style = oCell.value
                         End If
 
-                        oCell = oSheet.Cells(counter, 3)
+                        oCell = oRange.Cells(counter, 3)
                         If oCell.value Is Nothing Then
                             ' An empty count cell gives -1.
                             style.MaxFinds = -1
@@ -67,7 +67,7 @@ Public Class ExcelParser
                             style.MaxFinds = Convert.ToInt64(oCell.value)
                         End If
 
-                        oCell = oSheet.Cells(counter, 4)
+                        oCell = oRange.Cells(counter, 4)
                         If oCell.value Is Nothing Then
                             ' Defaults is a String, so an empty cell stores the text "-1".
                             style.Defaults = -1
@@ -97,8 +97,8 @@ Public Class ExcelParser
                 End If
 
                 releaseObject(oExcel)
-                releaseObject(oBooks)
-                releaseObject(oSheets)
+                releaseObject(oBook)
+                releaseObject(oSheet)
             End Try
         Else
 
