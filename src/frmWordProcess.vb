@@ -26,7 +26,7 @@ Public Class frmWordProcess
             Return
         End If
 
-        excelStyles = New OfficeModule.ExcelParser(txtExcelFile.Text, txtExcelSheet.Text).PasreExcelStyle()
+        excelStyles = New OfficeModule.ExcelParser(txtExcelFile.Text, txtExcelSheet.Text).ParseExcelStyle()
         If excelStyles Is Nothing = False Then
             wordParser = New OfficeModule.WordParser(txtWordFile.Text, txtTemplateFile.Text)
             wordParser.ExcelStyles = excelStyles

@@ -41,7 +41,7 @@ Public Class JobTests
 
     <Fact>
     Public Sub ExcelParser_ReadsTheRulesBottomUpBelowTheHeader()
-        Dim rules As ArrayList = New ExcelParser(files.Path("rules.xlsx"), "Rules").PasreExcelStyle()
+        Dim rules As ArrayList = New ExcelParser(files.Path("rules.xlsx"), "Rules").ParseExcelStyle()
         Dim last As ExcelStyle = CType(rules(0), ExcelStyle)
         Dim chapter As ExcelStyle = CType(rules(4), ExcelStyle)
         Assert.Equal(6, rules.Count)

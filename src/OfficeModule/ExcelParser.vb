@@ -23,7 +23,7 @@ Public Class ExcelParser
     ''' shared ErrorLog. Otherwise rows are appended to ExcelStylesList, and that same list is
     ''' returned, so repeated calls accumulate.
     ''' </summary>
-    Public Function PasreExcelStyle() As ArrayList
+    Public Function ParseExcelStyle() As ArrayList
         Dim oExcel As Object
         Dim oBook As Object
         Dim oSheet As Object

@@ -17,7 +17,7 @@ Partial Public Class WordParser
     Private _wordFilePath As String
     Private _templateFilePath As String
     Private _unFoundStyles As System.Text.StringBuilder
-    Private ParagraphDefination As ParagraphSetting
+    Private ParagraphDefinition As ParagraphSetting
     Private doc As Document
     Private docTemplate As Document
     Private wordApp As ApplicationClass
@@ -26,14 +26,14 @@ Partial Public Class WordParser
 
     Sub New()
         FilePath = String.Empty
-        TemplePath = String.Empty
+        TemplatePath = String.Empty
         UnFoundStyle = New System.Text.StringBuilder("")
         LogException = New ArrayList
     End Sub
 
     Public Sub New(ByVal FilePath As String, ByVal TemplatePath As String)
         Me.FilePath = FilePath
-        Me.TemplePath = TemplatePath
+        Me.TemplatePath = TemplatePath
         UnFoundStyle = New System.Text.StringBuilder("")
         LogException = New ArrayList
     End Sub
@@ -57,7 +57,7 @@ Partial Public Class WordParser
             _wordFilePath = Value
         End Set
     End Property
-    Public Property TemplePath() As String
+    Public Property TemplatePath() As String
         Get
             Return _templateFilePath
         End Get
@@ -100,7 +100,7 @@ Partial Public Class WordParser
             Do While iCount <= TotalCount
                 'First look for Table
                 If doc.Paragraphs(iCount).Range.Tables.Count > 0 Then
-                    ParagraphDefination = ParagraphSetting.Table
+                    ParagraphDefinition = ParagraphSetting.Table
                 Else
                     'get the paragraph text
                     ParagraphText = doc.Paragraphs(iCount).Range.Text
@@ -113,18 +113,18 @@ Partial Public Class WordParser
                     ' Words counts the paragraph mark as one more word, so a bare mark gives 1 and a
                     ' single-word paragraph 2.
                     If doc.Paragraphs(iCount).Range.Words.Count = 1 Or ParagraphText = "" Or ParagraphText = String.Empty Then
-                        ParagraphDefination = ParagraphSetting.EmptyParagraph
+                        ParagraphDefinition = ParagraphSetting.EmptyParagraph
                     Else
                         ' Other list types, such as picture bullets, are styled as plain paragraphs.
-                        ParagraphDefination = ParagraphSetting.ParagaraphStyle
+                        ParagraphDefinition = ParagraphSetting.ParagaraphStyle
                         If doc.Paragraphs(iCount).Range.ListFormat.ListType = WdListType.wdListNoNumbering Then
-                            ParagraphDefination = ParagraphSetting.ParagaraphStyle
+                            ParagraphDefinition = ParagraphSetting.ParagaraphStyle
                         End If
                         If doc.Paragraphs(iCount).Range.ListFormat.ListType = WdListType.wdListBullet Then
-                            ParagraphDefination = ParagraphSetting.WdListBullet
+                            ParagraphDefinition = ParagraphSetting.WdListBullet
                         End If
                         If doc.Paragraphs(iCount).Range.ListFormat.ListType = WdListType.wdListSimpleNumbering Then
-                            ParagraphDefination = ParagraphSetting.wdListSimpleNumbering
+                            ParagraphDefinition = ParagraphSetting.wdListSimpleNumbering
                         End If
 
 
@@ -133,10 +133,10 @@ Partial Public Class WordParser
                         ' ".", is numeric.
                         If ParagraphText <> String.Empty Then
                             If ParagraphText.Substring(0, 1) = "-" Then
-                                ParagraphDefination = ParagraphSetting.WdListBullet
+                                ParagraphDefinition = ParagraphSetting.WdListBullet
                             ElseIf ParagraphText.IndexOf(".") <> -1 Then
                                 If IsNumeric(ParagraphText.Substring(0, ParagraphText.IndexOf("."))) Then
-                                    ParagraphDefination = ParagraphSetting.wdListSimpleNumbering
+                                    ParagraphDefinition = ParagraphSetting.wdListSimpleNumbering
                                 End If
                             End If
                         End If
@@ -144,7 +144,7 @@ Partial Public Class WordParser
                 End If
 
                 'IdentifyNumbering
-                Select Case ParagraphDefination
+                Select Case ParagraphDefinition
                     Case OfficeModule.ParagraphSetting.Table
                         'there is no need for any styleing skip this code
                     Case OfficeModule.ParagraphSetting.EmptyParagraph
@@ -179,7 +179,7 @@ Partial Public Class WordParser
         End Try
     End Sub
 
-    Private Sub ListParagraphSettings(ByVal Paragaph As Paragraph, ByVal ListType As String)
+    Private Sub ListParagraphSettings(ByVal Paragraph As Paragraph, ByVal ListType As String)
         Dim StyleData As ExcelStyle
         Dim Index As Long
         Dim iCount As Long
@@ -196,7 +196,7 @@ Partial Public Class WordParser
             Next
             If Index <> -1 Then
                 StyleData = CType(ExcelStyles.Item(Index), ExcelStyle)
-                SetStyleParagraph(Paragaph, StyleData.Style)
+                SetStyleParagraph(Paragraph, StyleData.Style)
             End If
         Catch ex As Exception
             Dim LogError As LogException
@@ -206,7 +206,7 @@ Partial Public Class WordParser
 
     End Sub
 
-    Private Sub ParagraphStyleSetting(ByVal Paragaph As Paragraph)
+    Private Sub ParagraphStyleSetting(ByVal Paragraph As Paragraph)
         Dim StyleData As ExcelStyle
         Dim Index As Long
         Dim iCount As Long
@@ -214,7 +214,7 @@ Partial Public Class WordParser
         Try
             'look for paragraph style
             Index = -1
-            ParaText = Paragaph.Range.Text
+            ParaText = Paragraph.Range.Text
             ParaText = ParaText.ToUpper
 
             For iCount = 0 To ExcelStyles.Count - 1
@@ -222,7 +222,7 @@ Partial Public Class WordParser
                 ' Normalises the entry in place, to uppercase with no brackets or asterisks, so it
                 ' compares with the uppercased paragraph text.
                 StyleData.SearchString = StyleData.SearchString.ToUpper
-                StyleData.SearchString = FixSeacrhText(StyleData.SearchString)
+                StyleData.SearchString = FixSearchText(StyleData.SearchString)
 
 
                 ' An entry of "*" is already trimmed to "", and IndexOf("") returns 0, so it
@@ -240,7 +240,7 @@ Partial Public Class WordParser
                 StyleData = CType(ExcelStyles.Item(Index), ExcelStyle)
 
                 ' Founds counts only when SetStyleParagraph reports success.
-                If SetStyleParagraph(Paragaph, StyleData.Style) Then
+                If SetStyleParagraph(Paragraph, StyleData.Style) Then
                     StyleData.Founds = StyleData.Founds + 1
                 End If
             End If
@@ -252,7 +252,7 @@ Partial Public Class WordParser
         End Try
     End Sub
 
-    Private Function isExisitInUnFoundStyle(ByVal Style As String) As Boolean
+    Private Function isExistInUnFoundStyle(ByVal Style As String) As Boolean
         ' This is a substring test, so "Head" counts as present when "Heading 1" has been
         ' recorded.
         If UnFoundStyle.ToString.IndexOf(Style) = -1 Then
@@ -298,7 +298,7 @@ Partial Public Class WordParser
     End Function
 
 
-    Private Function FixSeacrhText(ByVal SearchText As String) As String
+    Private Function FixSearchText(ByVal SearchText As String) As String
         ' For example, "[*INTRO*]" becomes "INTRO". Brackets are removed first, then spaces and
         ' nulls, then the asterisks.
         SearchText = SearchText.TrimStart("[")

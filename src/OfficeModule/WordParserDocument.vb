@@ -9,8 +9,8 @@ Partial Public Class WordParser
         Try
             wordApp = New ApplicationClass()
             doc = wordApp.Documents.Open(FilePath)
-            docTemplate = wordApp.Documents.Open(TemplePath)
-            doc.CopyStylesFromTemplate(TemplePath)
+            docTemplate = wordApp.Documents.Open(TemplatePath)
+            doc.CopyStylesFromTemplate(TemplatePath)
             ParseWordStyle()
             doc.Save()
         Catch ex As Exception
@@ -23,13 +23,13 @@ Partial Public Class WordParser
     ''' <summary>
     ''' Returns False, and lists the style once in UnFoundStyle, where Word refuses it.
     ''' </summary>
-    Private Function SetStyleParagraph(ByVal Paragaph As Paragraph, ByVal Style As String) As Boolean
+    Private Function SetStyleParagraph(ByVal Paragraph As Paragraph, ByVal Style As String) As Boolean
         Style = FixStyleText(Style)
         Try
-            Paragaph.Style = Style
+            Paragraph.Style = Style
             Return True
         Catch ex As Exception
-            If Not isExisitInUnFoundStyle(Style) Then
+            If Not isExistInUnFoundStyle(Style) Then
                 UnFoundStyle.Append(Style & vbCrLf)
             End If
             Return False
