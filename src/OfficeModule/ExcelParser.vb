@@ -86,8 +86,7 @@ Public Class ExcelParser
                 Return ExcelStylesList
 
             Catch ex As Exception
-                Dim LogExcp As LogException = New LogException(ex.Source, ex.Message)
-                ErrorLog.Add(LogExcp)
+                ErrorLog.Add(New LogException(ex.Source, ex.Message))
                 Return Nothing
 
             Finally

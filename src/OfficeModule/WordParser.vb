@@ -173,9 +173,7 @@ Partial Public Class WordParser
         Catch ex As Exception
             ' A failure here stops all remaining paragraphs. The error is recorded and not
             ' rethrown.
-            Dim LogError As LogException
-            LogError = New LogException(ex.Source, ex.Message)
-            ErrorLog.Add(LogError)
+            ErrorLog.Add(New LogException(ex.Source, ex.Message))
         End Try
     End Sub
 
@@ -199,9 +197,7 @@ Partial Public Class WordParser
                 SetStyleParagraph(Paragraph, StyleData.Style)
             End If
         Catch ex As Exception
-            Dim LogError As LogException
-            LogError = New LogException(ex.Source, ex.Message)
-            ErrorLog.Add(LogError)
+            ErrorLog.Add(New LogException(ex.Source, ex.Message))
         End Try
 
     End Sub
@@ -246,9 +242,7 @@ Partial Public Class WordParser
             End If
 
         Catch ex As Exception
-            Dim LogError As LogException
-            LogError = New LogException(ex.Source, ex.Message)
-            ErrorLog.Add(LogError)
+            ErrorLog.Add(New LogException(ex.Source, ex.Message))
         End Try
     End Sub
 
@@ -268,9 +262,7 @@ Partial Public Class WordParser
             ' RouteDocument.
             wordApp.Application.Quit(missing, missing, missing)
         Catch ex As Exception
-            Dim LogError As LogException
-            LogError = New LogException(ex.Source, ex.Message)
-            ErrorLog.Add(LogError)
+            ErrorLog.Add(New LogException(ex.Source, ex.Message))
         End Try
     End Sub
 
@@ -320,9 +312,7 @@ Partial Public Class WordParser
             releaseObject(docTemplate)
             releaseObject(wordApp)
         Catch ex As Exception
-            Dim LogError As LogException
-            LogError = New LogException(ex.Source, ex.Message)
-            ErrorLog.Add(LogError)
+            ErrorLog.Add(New LogException(ex.Source, ex.Message))
         End Try
 
     End Sub

@@ -14,9 +14,7 @@ Partial Public Class WordParser
             ParseWordStyle()
             doc.Save()
         Catch ex As Exception
-            Dim LogError As LogException
-            LogError = New LogException(ex.Source, ex.Message)
-            ErrorLog.Add(LogError)
+            ErrorLog.Add(New LogException(ex.Source, ex.Message))
         End Try
     End Sub
 
