@@ -1,4 +1,4 @@
-Public Class JobTests
+Public Class WordDocumentAutomationStyleTests
     Private ReadOnly files As New TestFiles()
 
     <Fact>
