@@ -86,7 +86,8 @@ Public Class ExcelParser
                 Return ExcelStylesList
 
             Catch ex As Exception
-                ErrorLog.Add(New LogException(ex.Source, ex.Message))
+                Dim LogExcp As LogException = New LogException(ex.Source, ex.Message)
+                ErrorLog.Add(LogExcp)
                 Return Nothing
 
             Finally

@@ -173,7 +173,9 @@ Partial Public Class WordParser
         Catch ex As Exception
             ' A failure here stops all remaining paragraphs. The error is recorded and not
             ' rethrown.
-            ErrorLog.Add(New LogException(ex.Source, ex.Message))
+            Dim LogError As LogException
+            LogError = New LogException(ex.Source, ex.Message)
+            ErrorLog.Add(LogError)
         End Try
     End Sub
 
@@ -197,7 +199,9 @@ Partial Public Class WordParser
                 SetStyleParagraph(Paragraph, StyleData.Style)
             End If
         Catch ex As Exception
-            ErrorLog.Add(New LogException(ex.Source, ex.Message))
+            Dim LogError As LogException
+            LogError = New LogException(ex.Source, ex.Message)
+            ErrorLog.Add(LogError)
         End Try
 
     End Sub
@@ -242,7 +246,9 @@ Partial Public Class WordParser
             End If
 
         Catch ex As Exception
-            ErrorLog.Add(New LogException(ex.Source, ex.Message))
+            Dim LogError As LogException
+            LogError = New LogException(ex.Source, ex.Message)
+            ErrorLog.Add(LogError)
         End Try
     End Sub
 
@@ -262,7 +268,9 @@ Partial Public Class WordParser
             ' RouteDocument.
             wordApp.Application.Quit(missing, missing, missing)
         Catch ex As Exception
-            ErrorLog.Add(New LogException(ex.Source, ex.Message))
+            Dim LogError As LogException
+            LogError = New LogException(ex.Source, ex.Message)
+            ErrorLog.Add(LogError)
         End Try
     End Sub
 
@@ -312,7 +320,9 @@ Partial Public Class WordParser
             releaseObject(docTemplate)
             releaseObject(wordApp)
         Catch ex As Exception
-            ErrorLog.Add(New LogException(ex.Source, ex.Message))
+            Dim LogError As LogException
+            LogError = New LogException(ex.Source, ex.Message)
+            ErrorLog.Add(LogError)
         End Try
 
     End Sub

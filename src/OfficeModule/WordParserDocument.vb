@@ -14,7 +14,9 @@ Partial Public Class WordParser
             ParseWordStyle()
             doc.Save()
         Catch ex As Exception
-            ErrorLog.Add(New LogException(ex.Source, ex.Message))
+            Dim LogError As LogException
+            LogError = New LogException(ex.Source, ex.Message)
+            ErrorLog.Add(LogError)
         End Try
     End Sub
 
